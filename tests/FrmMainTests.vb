@@ -1,0 +1,79 @@
+Imports DrvGDI.VB
+
+''' <summary>The program's jobs, driven through its own form as a user drives them.</summary>
+Public Class FrmMainTests
+
+    <Fact>
+    Public Sub StartShowsTheWindowAndEndClosesIt()
+        Dim app As New Global.DrvGDI.VB.My.MyApplication()
+        Dim shown As frmMain = Nothing
+        Dim look As New Timer With {.Interval = 200}
+        AddHandler look.Tick,
+            Sub()
+                look.Stop()
+                shown = CType(Application.OpenForms(0), frmMain)
+                Assert.Equal(Of String)({"プリンタ", "枚数", "枚", "印刷", "終了"},
+                    {shown.fixPrinter.Text, shown.fixMaisu.Text, shown.fixMai.Text, shown.cmdPrint.Text, shown.cmdEnd.Text})
+                Assert.Equal("1", shown.txtSu.Text)
+                shown.cmdEnd.PerformClick()
+            End Sub
+        look.Start()
+        app.Run(New String() {})
+        Assert.True(shown.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub LoadListsABlankEntryThenThePrinters()
+        Using form As New frmMain()
+            form.Show()
+            Assert.Equal(Of Object)({"", "LABEL"}, form.cboPrinter.Items.Cast(Of Object)())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PrintSendsTheLabelsWithAllTheirTexts()
+        FormDriver.ClearLabels()
+        Using form As New frmMain()
+            form.Show()
+            form.cboPrinter.SelectedItem = "LABEL"
+            form.txtSu.Text = "2"
+            Assert.Empty(FormDriver.Click(form.cmdPrint))
+            Assert.True(form.cmdPrint.Enabled)
+        End Using
+        Dim labels As String() = FormDriver.WaitForLabels(2)
+        Assert.Equal(2, labels.Length)
+        Dim text As String = FormDriver.TextOf(labels(0))
+        For Each expected As String In {"商品コード", "12345", "賞　味　期　限", "12/31", "ロット（Ｎｏ）", "SATO-1", "*SATO*"}
+            Assert.Contains(expected, text)
+        Next
+    End Sub
+
+    <Theory>
+    <InlineData("", "1", "出力先のプリンタが設定されていません。")>
+    <InlineData("LABEL", "", "枚数が設定されていません。")>
+    <InlineData("LABEL", "0", "枚数の設定に誤りがあります。")>
+    <InlineData("LABEL", "x", "ラベル発行の設定に誤りがあります。")>
+    Public Sub PrintRefusesAWrongSettingWithItsMessage(ByVal printer As String, ByVal count As String, ByVal message As String)
+        FormDriver.ClearLabels()
+        Using form As New frmMain()
+            form.Show()
+            form.cboPrinter.SelectedItem = printer
+            form.txtSu.Text = count
+            Assert.Equal({message}, FormDriver.Click(form.cmdPrint))
+            Assert.True(form.cmdPrint.Enabled)
+        End Using
+        Threading.Thread.Sleep(2000)
+        Assert.Empty(IO.Directory.GetFiles(FormDriver.LabelFolder))
+    End Sub
+
+    <Fact>
+    Public Sub PrintReportsAFailureWhileDrawing()
+        Using form As New frmMain()
+            form.Show()
+            form.cboPrinter.SelectedItem = "LABEL"
+            form.picBitMap.Image = Nothing
+            Assert.Equal({"ラベル発行に失敗しました。"}, FormDriver.Click(form.cmdPrint))
+            Assert.True(form.cmdPrint.Enabled)
+        End Using
+    End Sub
+End Class
