@@ -6,20 +6,19 @@ Public Class FrmMainTests
     <Fact>
     Public Sub StartShowsTheWindowAndEndClosesIt()
         Dim app As New Global.DrvGDI.VB.My.MyApplication()
-        Dim shown As frmMain = Nothing
+        Dim seen As String() = Nothing
         Dim look As New Timer With {.Interval = 200}
         AddHandler look.Tick,
             Sub()
                 look.Stop()
-                shown = CType(Application.OpenForms(0), frmMain)
-                Assert.Equal(Of String)({"プリンタ", "枚数", "枚", "印刷", "終了"},
-                    {shown.fixPrinter.Text, shown.fixMaisu.Text, shown.fixMai.Text, shown.cmdPrint.Text, shown.cmdEnd.Text})
-                Assert.Equal("1", shown.txtSu.Text)
+                Dim shown As frmMain = CType(Application.OpenForms(0), frmMain)
+                seen = {shown.fixPrinter.Text, shown.fixMaisu.Text, shown.txtSu.Text, shown.fixMai.Text, shown.cmdPrint.Text, shown.cmdEnd.Text}
                 shown.cmdEnd.PerformClick()
             End Sub
         look.Start()
         app.Run(New String() {})
-        Assert.True(shown.IsDisposed)
+        Assert.Equal({"プリンタ", "枚数", "1", "枚", "印刷", "終了"}, seen)
+        Assert.Empty(Application.OpenForms)
     End Sub
 
     <Fact>
