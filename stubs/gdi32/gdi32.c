@@ -32,15 +32,14 @@ typedef struct { void *family; int height; } Font;
 static void *selected_hdc;
 static Font *selected_font;
 
-/* Converts len bytes of text from one encoding to UTF-16; returns the number of characters. */
-static int to_utf16(const char *from, char *text, size_t len, WCHAR *out, size_t room)
+/* Converts len bytes of text from one encoding to another; returns the number of bytes written. */
+static size_t recode(const char *to, const char *from, char *text, size_t len, char *out, size_t room)
 {
-    iconv_t cd = iconv_open("UTF-16LE", from);
-    char *in = text, *o = (char *)out;
-    size_t left = room * sizeof(WCHAR);
-    iconv(cd, &in, &len, &o, &left);
+    iconv_t cd = iconv_open(to, from);
+    char *o = out;
+    iconv(cd, &text, &len, &o, &room);
     iconv_close(cd);
-    return (int)((o - (char *)out) / sizeof(WCHAR));
+    return (size_t)(o - out);
 }
 
 /*
@@ -66,7 +65,7 @@ void *CreateFont(int nHeight, int nWidth, int nEscapement, int nOrientation, int
 {
     WCHAR face[64] = {0};
     Font *font = calloc(1, sizeof(Font));
-    to_utf16("UTF-8", lpszFace, strlen(lpszFace), face, 63);
+    recode("UTF-16LE", "UTF-8", lpszFace, strlen(lpszFace), (char *)face, sizeof(face) - sizeof(WCHAR));
     /* As GDI does, a face the machine lacks maps to another font. */
     if (GdipCreateFontFamilyFromName(face, NULL, &font->family) != 0)
         GdipGetGenericFontFamilySansSerif(&font->family);
@@ -99,24 +98,19 @@ int TextOut(void *hdc, int nXStart, int nYStart, char *lpString, int cbString)
     void *gdi_font, *brush, *dc;
     WCHAR text[256];
     char ansi[512];
-    size_t in_left = strlen(lpString), out_left = sizeof(ansi), cb;
-    char *in = lpString, *out = ansi;
+    size_t cb;
     float dpi;
     int i, chars, unit;
     RectF at;
-    iconv_t cd;
 
     if (font == NULL)
         return 0;
 
     /* cbString counts bytes in the ANSI code page of a Japanese Windows. */
-    cd = iconv_open("CP932", "UTF-8");
-    iconv(cd, &in, &in_left, &out, &out_left);
-    iconv_close(cd);
-    cb = (size_t)(out - ansi);
+    cb = recode("CP932", "UTF-8", lpString, strlen(lpString), ansi, sizeof(ansi));
     if ((size_t)cbString < cb)
         cb = (size_t)cbString;
-    chars = to_utf16("CP932", ansi, cb, text, 256);
+    chars = (int)(recode("UTF-16LE", "CP932", ansi, cb, (char *)text, sizeof(text)) / sizeof(WCHAR));
     keep_whole_characters(lpString);
 
     /* The device context is the Graphics itself, marked busy until ReleaseHdc. */
