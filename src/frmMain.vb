@@ -117,10 +117,15 @@ Public Class frmMain
         AddHandler pd.PrintPage, AddressOf pd_PrintPage
         ' Print raises PrintPage before it returns, so the button stays disabled for the whole
         ' job. HasMorePages is never set, so each job is one label repeated Copies times.
-        pd.Print()
-
-        '点滅操作の禁止の解除 ==========================================
-        cmdPrint.Enabled = True
+        Try
+            pd.Print()
+        Catch ex As Exception
+            MsgBox("ラベル発行に失敗しました。", MsgBoxStyle.OkOnly, "ラベル発行")
+        Finally
+            '点滅操作の禁止の解除 ==========================================
+            cmdPrint.Enabled = True
+            pd.Dispose()
+        End Try
 
     End Sub
     ''' <summary>
@@ -174,26 +179,34 @@ Public Class frmMain
             sngX = 41
             sngY = 18
 
-            e.Graphics.DrawString("商品コード", New Font("ＭＳ ゴシック", sngSize), Brushes.Black, sngX, sngY)
+            Using fnt As New Font("ＭＳ ゴシック", sngSize)
+                e.Graphics.DrawString("商品コード", fnt, Brushes.Black, sngX, sngY)
+            End Using
 
             sngSize = 16
             sngX = 72
             sngY = 18
 
-            e.Graphics.DrawString("12345", New Font("Arial", sngSize), Brushes.Black, sngX, sngY)
+            Using fnt As New Font("Arial", sngSize)
+                e.Graphics.DrawString("12345", fnt, Brushes.Black, sngX, sngY)
+            End Using
 
             '二行目
             sngSize = 14
             sngX = 41
             sngY = 25
 
-            e.Graphics.DrawString("商　品　名", New Font("ＭＳ ゴシック", sngSize), Brushes.Black, sngX, sngY)
+            Using fnt As New Font("ＭＳ ゴシック", sngSize)
+                e.Graphics.DrawString("商　品　名", fnt, Brushes.Black, sngX, sngY)
+            End Using
 
             sngSize = 16
             sngX = 72
             sngY = 25
 
-            e.Graphics.DrawString("SATO", New Font("Arial", sngSize), Brushes.Black, sngX, sngY)
+            Using fnt As New Font("Arial", sngSize)
+                e.Graphics.DrawString("SATO", fnt, Brushes.Black, sngX, sngY)
+            End Using
 
             '=================文字出力にデバイスコンテキスト使用=================
             '初期化
@@ -252,8 +265,9 @@ Public Class frmMain
             PrintTextOut(hdc, lXpos, lYpos, "*SATO*", 6)    'テキスト印刷
 
             'デバイスコンテキストの削除
-            DeleteObject(mFont)
             SelectObject(hdc, mFontOld)
+            DeleteObject(mFont)
+            mFont = IntPtr.Zero
 
             'サポートハンドルの解放
             e.Graphics.ReleaseHdc(hdc)
@@ -272,6 +286,9 @@ Public Class frmMain
     ''' <param name="fontFamily">フォント名</param>
     ''' <param name="fontSize">フォントサイズ</param>
     Private Sub SetFont(ByVal control As IntPtr, ByVal fontFamily As String, ByVal fontSize As Integer)
+
+        '前のフォントを元に戻して削除
+        If mFont <> IntPtr.Zero Then DeleteObject(SelectObject(control, mFontOld))
 
         'フォントライブラリの作成
         mFont = CreateFont(fontSize * (-1), 0, 0, 0, 400, False, False, False, 1, 0, 0, 0, 0, fontFamily)

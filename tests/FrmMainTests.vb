@@ -47,6 +47,22 @@ Public Class FrmMainTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub PrintPageSelectsTheDeviceContextsOwnFontBack()
+        Using form As New frmMain(), page As New Drawing.Bitmap(800, 600), g As Drawing.Graphics = Drawing.Graphics.FromImage(page)
+            Dim hdc As IntPtr = g.GetHdc()
+            Dim own As IntPtr = frmMain.CreateFont(-18, 0, 0, 0, 400, False, False, False, 1, 0, 0, 0, 0, "Arial")
+            frmMain.SelectObject(hdc, own)
+            g.ReleaseHdc(hdc)
+            Dim area As New Drawing.Rectangle(0, 0, 800, 600)
+            GetType(frmMain).GetMethod("pd_PrintPage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form, {form, New Drawing.Printing.PrintPageEventArgs(g, area, area, New Drawing.Printing.PageSettings())})
+            hdc = g.GetHdc()
+            Dim selected As IntPtr = frmMain.SelectObject(hdc, IntPtr.Zero)
+            g.ReleaseHdc(hdc)
+            Assert.Equal(own, selected)
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("", "1", "出力先のプリンタが設定されていません。")>
     <InlineData("LABEL", "", "枚数が設定されていません。")>

@@ -82,11 +82,12 @@ void *SelectObject(void *hdc, void *hFont)
     return before;
 }
 
+/* As GDI does, refuses a font that is still selected into the device context. */
 int DeleteObject(void *hObject)
 {
     Font *font = hObject;
-    if (font == selected_font)
-        selected_font = NULL;
+    if (font == NULL || font == selected_font)
+        return 0;
     GdipDeleteFontFamily(font->family);
     free(font);
     return 1;
