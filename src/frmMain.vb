@@ -282,25 +282,25 @@ Public Class frmMain
     ''' <summary>
     ''' フォント設定
     ''' </summary>
-    ''' <param name="control">コントロール</param>
+    ''' <param name="hdc">デバイスコンテキスト</param>
     ''' <param name="fontFamily">フォント名</param>
     ''' <param name="fontSize">フォントサイズ</param>
-    Private Sub SetFont(ByVal control As IntPtr, ByVal fontFamily As String, ByVal fontSize As Integer)
+    Private Sub SetFont(ByVal hdc As IntPtr, ByVal fontFamily As String, ByVal fontSize As Integer)
 
         '前のフォントを元に戻して削除
-        If mFont <> IntPtr.Zero Then DeleteObject(SelectObject(control, mFontOld))
+        If mFont <> IntPtr.Zero Then DeleteObject(SelectObject(hdc, mFontOld))
 
         'フォントライブラリの作成
         mFont = CreateFont(fontSize * (-1), 0, 0, 0, 400, False, False, False, 1, 0, 0, 0, 0, fontFamily)
 
         'デバイスコンテキストの選択
-        mFontOld = SelectObject(control, mFont)
+        mFontOld = SelectObject(hdc, mFont)
 
     End Sub
     ''' <summary>
     ''' テキストの出力印刷
     ''' </summary>
-    ''' <param name="hdc">ボジトル</param>
+    ''' <param name="hdc">デバイスコンテキスト</param>
     ''' <param name="intX">位置（横）</param>
     ''' <param name="intY">位置（縦）</param>
     ''' <param name="strPrint">印刷テキスト</param>
