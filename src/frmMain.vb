@@ -134,10 +134,10 @@ Public Class frmMain
     Private Sub pd_PrintPage(ByVal sender As System.Object, ByVal e As PrintPageEventArgs)
 
         ' Pen width is read in the page unit at draw time, so this is 1 mm.
-        Const sinscale As Single = 1
+        Const sngPenWidth As Single = 1
 
         'ペンの作成
-        Dim pn As Pen = New Pen(Color.Black, sinscale)
+        Dim pn As Pen = New Pen(Color.Black, sngPenWidth)
         Try
 
             Dim sngX As Single = 0           'Positon x
