@@ -306,16 +306,16 @@ Public Class frmMain
     ''' <param name="strPrint">印刷テキスト</param>
     ''' <param name="intCount">キャラクター数</param>
     Private Sub PrintTextOut(ByVal hdc As IntPtr, ByVal intX As Integer, ByVal intY As Integer, ByVal strPrint As String, ByVal intCount As Integer)
-        Dim db1 As Double = 0.125
-        Dim int1 As Integer
-        Dim int2 As Integer
+        Dim dblMmPerDot As Double = 0.125
+        Dim intDotX As Integer
+        Dim intDotY As Integer
 
         ' Millimetres become device units at 0.125 mm each, so 42 gives 336 and 33 gives 264.
         ' Convert.ToInt16 throws OverflowException above 32767, which is about 4096 mm.
-        int1 = Convert.ToInt16(intX / db1)
-        int2 = Convert.ToInt16(intY / db1)
+        intDotX = Convert.ToInt16(intX / dblMmPerDot)
+        intDotY = Convert.ToInt16(intY / dblMmPerDot)
 
-        Call TextOut(hdc, int1, int2, strPrint, intCount)
+        Call TextOut(hdc, intDotX, intDotY, strPrint, intCount)
 
     End Sub
 #End Region
